@@ -154,6 +154,8 @@ Public Class converter
     ConversionWriter.Flush()
     ConversionWriter.Close()
 
+    Return True
+
   End Function
 
   Public Function ConvertToFile(ByVal SourceFilePath As String, ByVal OutputFilePath As String, ByVal XMLStyleSheetPath As String, ByVal Overwrite As Boolean) As Boolean
@@ -387,6 +389,9 @@ Public Class converter
             If RecordValue.EndsWith(m_recordStructureInfo.TextQualifier) Then
               RecordValue = RecordValue.Substring(0, RecordValue.Length - 1)
             End If
+
+            'Remove any double quotes for escape characters.
+            RecordValue = RecordValue.Replace(m_recordStructureInfo.TextQualifier & m_recordStructureInfo.TextQualifier, m_recordStructureInfo.TextQualifier)
 
             RecordContentArray(ArrayUbound) = RecordValue
             CurrLine = CurrLine.Substring(FoundDelimiter + 1).Trim
