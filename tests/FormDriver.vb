@@ -21,11 +21,6 @@ Friend Module FormDriver
         obj.GetType().GetMethod(name, Flags).Invoke(obj, args)
     End Sub
 
-    'Raises a control's event the way Windows Forms does, for example OnDoubleClick.
-    Public Sub Raise(ByVal ctl As Control, ByVal onEvent As String)
-        CallPrivate(ctl, onEvent, EventArgs.Empty)
-    End Sub
-
     'Runs a step and answers each modal form it shows with the next answer: a DialogResult
     '(OK on a file dialog clicks its Open or Save button), or an Action(Of Form) that looks at the
     'form before it is closed. Once the answers run out, Cancel. Returns the message boxes' texts.

@@ -39,7 +39,7 @@ Public Class frmMainTests
     Private Sub SetValue(ByVal row As Integer, ByVal start As Integer, ByVal length As Integer, Optional ByVal button As String = "toolSetValue")
         Dim lstv = Ctl(Of ListView)("lstvProperties")
         lstv.Items(row).Selected = True
-        Raise(lstv, "OnDoubleClick")
+        CallPrivate(lstv, "OnDoubleClick", EventArgs.Empty)
         Ctl(Of TextBox)("txtFlatFile").Select(start, length)
         Click(button)
     End Sub

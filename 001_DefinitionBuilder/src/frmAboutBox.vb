@@ -7,8 +7,4 @@ Public Class frmAboutBox
         lblVersion.Text = "Version " & My.Application.Info.Version.ToString
     End Sub
 
-    Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
-        Me.Close()
-    End Sub
-
 End Class
