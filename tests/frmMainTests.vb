@@ -74,6 +74,15 @@ Public Class frmMainTests
         Return Ctl(Of ListView)("lstvFields").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
     End Function
 
+    'Adds a field and clicks File > Save; returns the field names that the file then holds, sorted.
+    Private Function AddFieldAndSave(ByVal name As String, ByVal path As String) As String()
+        AddField(name)
+        Click("mnuMainFileSave")
+        Dim xdoc As New Xml.XmlDocument
+        xdoc.Load(path)
+        Return xdoc.SelectNodes("definition/fields/field/@name").Cast(Of Xml.XmlNode).Select(Function(n) n.Value).OrderBy(Function(n) n).ToArray()
+    End Function
+
     'Locks the record, adds Id (line 1, 4 to 7) and Street (line 2 from 3, open end), Save.
     Private Function BuildAndSave() As String
         LockRecord()
@@ -176,6 +185,7 @@ Public Class frmMainTests
         Assert.Equal({"Id", "Street"}, FieldNames())
         Assert.Equal(Record, Ctl(Of TextBox)("txtFlatFile").Text)
         Assert.Equal("def.xml" & Title, m_frm.Text)
+        Assert.Equal({"Id", "Street", "Zip"}, AddFieldAndSave("Zip", path))
     End Sub
 
     <Fact>
@@ -191,7 +201,7 @@ Public Class frmMainTests
 
     <Fact>
     Public Sub ViewDatasetShowsEveryRecordAsARow()
-        BuildAndSave()
+        Dim path = BuildAndSave()
         Dim rows As New List(Of String)
         Click("toolViewDataset", New Action(Of Form)(
               Sub(frm)
@@ -200,6 +210,7 @@ Public Class frmMainTests
                   Next
               End Sub))
         Assert.Equal({"001|12 Main St", "002|9 Oak Ave"}, rows)
+        Assert.Equal({"Id", "Street", "Zip"}, AddFieldAndSave("Zip", path))
     End Sub
 
     <Fact>

@@ -581,6 +581,7 @@ Public Class frmMain
                     ' or entities that the file references.
                     xtr.XmlResolver = Nothing
                     xdoc.Load(xtr)
+                    xtr.Close()
 
                     'Check version number.
                     If xdoc.SelectSingleNode("definition").Attributes("version").InnerText = "1.0" Then
@@ -780,6 +781,7 @@ Public Class frmMain
                 xtr = New XmlTextReader(m_strFileName)
                 xtr.XmlResolver = Nothing
                 xdoc.Load(xtr)
+                xtr.Close()
 
                 'Load flat file.
                 tr = New StreamReader(dlgOpenDataFile.OpenFile)
