@@ -9,6 +9,7 @@ Public Class frmMainTests
                                      "HDR002 Jones" & vbCrLf & "  9 Oak Ave" & vbCrLf & "END" & vbCrLf
     Private Const Record As String = "HDR001 Smith" & vbCrLf & "  12 Main St" & vbCrLf
     Private Const Title As String = " - Talrovo FlatFile Import Definition Builder"
+    Private Const Question As String = "The definition file has changed." & vbCrLf & vbCrLf & "Do you want to save the changes?"
 
     Private m_frm As New frmMain
     Private m_strFlatFile As String = TempFile("flat.txt", Sample)
@@ -54,6 +55,11 @@ Public Class frmMainTests
     'Add Field, then the name is typed into the label edit and Enter ends it.
     Private Function AddField(ByVal name As String, ByVal ParamArray answers() As Object) As List(Of String)
         Click("toolAddField")
+        Return EditLabel(name, answers)
+    End Function
+
+    'Types the name into the field list's label edit and ends it with Enter.
+    Private Function EditLabel(ByVal name As String, ByVal ParamArray answers() As Object) As List(Of String)
         Dim edit = Member(Ctl(Of ListView)("lstvFields"), "item_control")
         Dim box = CType(Member(edit, "edit_text_box"), TextBox)
         box.Text = name
@@ -90,6 +96,11 @@ Public Class frmMainTests
         SetRange("Id", 3, 3)
         AddField("Street")
         SetRange("Street", 16, 0)
+        Return SaveAs()
+    End Function
+
+    'File > Save on a definition that has no file yet, to def.xml in a new folder.
+    Private Function SaveAs() As String
         Dim path = TempFile("def.xml")
         Ctl(Of SaveFileDialog)("dlgSaveDefinitionFile").FileName = path
         Click("mnuMainFileSave", DialogResult.OK)
@@ -142,6 +153,7 @@ Public Class frmMainTests
         LockRecord()
         AddField("Name")
         Assert.Equal({"Line=1", "Position Start=8", "Position End=13", "Format=0"}, SetRange("Name", 7, 5))
+        Assert.Equal({"Line=1", "Position Start=1", "Position End=4", "Format=0"}, SetRange("Name", 0, 3))
     End Sub
 
     <Fact>
@@ -155,11 +167,13 @@ Public Class frmMainTests
     Public Sub DeleteFieldRemovesItAfterYes()
         LockRecord()
         AddField("Id")
+        SaveAs()
         Ctl(Of ListView)("lstvFields").Items(0).Selected = True
         Assert.Equal({"Are you sure you want to delete this field?"}, Click("cmnuFieldsDeleteField", DialogResult.No))
         Assert.Equal({"Id"}, FieldNames())
         Click("cmnuFieldsDeleteField", DialogResult.Yes)
         Assert.Empty(FieldNames())
+        Assert.Equal({Question}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
     End Sub
 
     <Fact>
@@ -174,6 +188,19 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
+    Public Sub SaveBeforeAnyFieldOpensAgainAndAFailedSaveSaysSo()
+        LockRecord()
+        Dim path = SaveAs()
+        Ctl(Of OpenFileDialog)("dlgOpenDefinitionFile").FileName = path
+        Assert.Empty(Click("mnuMainFileOpen", DialogResult.OK, DialogResult.OK))
+        Assert.Equal(Record, Ctl(Of TextBox)("txtFlatFile").Text)
+        AddField("Id")
+        IO.Directory.Delete(IO.Path.GetDirectoryName(path), True)
+        Assert.Equal({"An error occurred while saving the definition file."}, Click("mnuMainFileSave", DialogResult.OK))
+        Assert.Equal({Question}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
+    End Sub
+
+    <Fact>
     Public Sub OpenListsTheFieldsAndLocksTheRecordAgain()
         Dim path = BuildAndSave()
         Answer(AddressOf m_frm.Dispose)
@@ -185,7 +212,10 @@ Public Class frmMainTests
         Assert.Equal({"Id", "Street"}, FieldNames())
         Assert.Equal(Record, Ctl(Of TextBox)("txtFlatFile").Text)
         Assert.Equal("def.xml" & Title, m_frm.Text)
-        Assert.Equal({"Id", "Street", "Zip"}, AddFieldAndSave("Zip", path))
+        Ctl(Of ListView)("lstvFields").Items(1).BeginEdit()
+        EditLabel("Road")
+        Assert.Equal({Question}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
+        Assert.Equal({"Id", "Road", "Zip"}, AddFieldAndSave("Zip", path))
     End Sub
 
     <Fact>
@@ -211,12 +241,15 @@ Public Class frmMainTests
               End Sub))
         Assert.Equal({"001|12 Main St", "002|9 Oak Ave"}, rows)
         Assert.Equal({"Id", "Street", "Zip"}, AddFieldAndSave("Zip", path))
+        AddField("Phone")
+        Assert.Equal({Question}, Click("toolViewDataset", DialogResult.No, DialogResult.OK))
+        Assert.Equal({Question}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
     End Sub
 
     <Fact>
     Public Sub CloseWithChangesKeepsTheWindowOnCancelAndExitDiscardsOnNo()
         LockRecord()
-        Assert.Equal({"The definition file has changed." & vbCrLf & vbCrLf & "Do you want to save the changes?"}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
+        Assert.Equal({Question}, Answer(AddressOf m_frm.Close, DialogResult.Cancel))
         Assert.True(m_frm.Visible)
         Click("mnuMainFileExit", DialogResult.No)
         Assert.False(m_frm.Visible)

@@ -134,6 +134,9 @@ Public Class frmMain
             Next
 
             If Not blnExistingName Then
+                ' A cancelled edit gives no label and changes nothing.
+                If Not IsNothing(e.Label) Then m_blnFileChanged = True
+
                 'Prepare for changes so that list is sorted.
                 lstvFields.SelectedItems.Clear()
                 lstvFields.Items(e.Item).Selected = True
@@ -153,6 +156,7 @@ Public Class frmMain
             'Check to make sure user wants to delete field.
             If MessageBox.Show("Are you sure you want to delete this field?", "Delete Field", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                 lstvFields.Items.Remove(lstvFields.SelectedItems(0))
+                m_blnFileChanged = True
             End If
         End If
     End Sub
@@ -221,6 +225,9 @@ Public Class frmMain
         'Check if any changes have been made and prompt user prior to exiting.
         If m_blnFileChanged Then
             If FileChangedAsk() Then
+                ' Clearing the flag stops the FormClosing handler, which Application.Exit
+                ' raises, from asking a second time.
+                m_blnFileChanged = False
                 Application.Exit()
             End If
         Else
@@ -251,7 +258,7 @@ Public Class frmMain
                         intLineNum = 0
 
                         'Find line number of starting position of range.
-                        intLineStart = txtFlatFile.SelectionStart
+                        intLineStart = txtFlatFile.SelectionStart + 1
                         While InStrRev(txtFlatFile.Text, vbCrLf, intLineStart) > 0
                             intLineStart = InStrRev(txtFlatFile.Text, vbCrLf, intLineStart) - 1
                             intLineNum = intLineNum + 1
@@ -263,7 +270,7 @@ Public Class frmMain
 
                             'Find position start.
                             Dim intRecordStart As Integer
-                            intRecordStart = InStrRev(txtFlatFile.Text, vbCrLf, txtFlatFile.SelectionStart)
+                            intRecordStart = InStrRev(txtFlatFile.Text, vbCrLf, txtFlatFile.SelectionStart + 1)
                             intStartPos = txtFlatFile.SelectionStart - intRecordStart
                             ' On the first line no CRLF precedes the selection, so InStrRev gave 0
                             ' and the start is still the 0-based SelectionStart. Adding one makes
@@ -434,9 +441,6 @@ Public Class frmMain
                     'Return True if save was successful.
                     Return SaveFile(False)
                 Case Windows.Forms.DialogResult.No
-                    ' Clearing the flag stops the FormClosing handler, which Application.Exit
-                    ' raises, from asking a second time.
-                    m_blnFileChanged = False
                     Return True
                 Case Windows.Forms.DialogResult.Cancel
                     Return False
@@ -473,7 +477,7 @@ Public Class frmMain
                     ' is included, the following lines are appended, and the loop stops at the
                     ' first line starting with the end text, which is left out. Each kept line
                     ' ends in vbCrLf, and Set Value counts lines and columns in this text.
-                    Do
+                    Do While tr.Peek <> -1
                         'Load next line.
                         strLine = tr.ReadLine
 
@@ -499,7 +503,7 @@ Public Class frmMain
                                 strRecord = strRecord & strLine & vbCrLf
                             End If
                         End If
-                    Loop While tr.Peek <> -1
+                    Loop
                     tr.Close()
 
                     'Check to see if a record was located and locked based on parameters.
@@ -714,9 +718,10 @@ Public Class frmMain
                 xnodeDefinition.AppendChild(xnodeRecordEndText)
                 xnodeDefinition.AppendChild(xnodeDataType)
 
-                'Handle fields if any exist.
+                'Handle fields if any exist. The fields element is written even when empty, since
+                'OpenFile and the converter read it.
+                xnodeFields = xdoc.CreateNode(XmlNodeType.Element, "fields", "")
                 If lstvFields.Items.Count > 0 Then
-                    xnodeFields = xdoc.CreateNode(XmlNodeType.Element, "fields", "")
                     intFields = lstvFields.Items.Count - 1
                     For i = 0 To intFields
                         xnodeField = xdoc.CreateNode(XmlNodeType.Element, "field", "")
@@ -742,8 +747,8 @@ Public Class frmMain
                         xnodeField.Attributes.Append(xattFormat)
                         xnodeFields.AppendChild(xnodeField)
                     Next
-                    xnodeDefinition.AppendChild(xnodeFields)
                 End If
+                xnodeDefinition.AppendChild(xnodeFields)
 
                 'Add element to document and save to file.
                 xdoc.AppendChild(xnodeDefinition)
@@ -759,6 +764,7 @@ Public Class frmMain
                 Return False
             End If
         Catch ex As Exception
+            MessageBox.Show("An error occurred while saving the definition file.", "Save File", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Finally
         End Try
@@ -802,7 +808,9 @@ Public Class frmMain
                 MessageBox.Show("Definition file must be saved inorder to view dataset.", "View Dataset", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
         Catch ex As Exception
+            MessageBox.Show("An error occurred while loading the dataset.", "View Dataset", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If Not IsNothing(tr) Then tr.Close()
             Me.Cursor = Cursors.Default
 
         End Try
