@@ -23,6 +23,12 @@ Public Class converterTests
         Return New converter(xdoc)
     End Function
 
+    'Fields A, B and C at positions 1 to 3 of a delimited line.
+    Private Function Delimited(ByVal delimiter As String, ByVal qualifier As String) As converter
+        Return Definition("<definition version=""1.0""><delimiter>" & delimiter & "</delimiter><textqualifier>" & qualifier & "</textqualifier><datatype>Delimited</datatype><fields>" &
+                          "<field name=""A"" position=""1"" format=""0"" /><field name=""B"" position=""2"" format=""0"" /><field name=""C"" position=""3"" format=""0"" /></fields></definition>")
+    End Function
+
     Private Function Rows(ByVal ds As DataSet) As String()
         Return ds.Tables("record").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
@@ -51,6 +57,14 @@ Public Class converterTests
                               "<field name=""City"" position=""2"" format=""0"" /><field name=""Name"" position=""1"" format=""0"" /><field name=""None"" position=""4"" format=""0"" /></fields></definition>")
         Dim lines = """Smith, John"",Springfield " & vbCrLf & """Lee """"Al"""""",""The """"Ville"""""""
         Assert.Equal({"Springfield|Smith, John|", "The ""Ville""|Lee ""Al""|"}, Rows(conv.ConvertToDataset(New IO.StringReader(lines))))
+    End Sub
+
+    <Fact>
+    Public Sub DelimitedKeepsEmptyTabFieldsWithNoQualifierAndEndsAnUnclosedQualifier()
+        Assert.Equal({"a||c"}, Rows(Delimited("&#9;", "").ConvertToDataset(New IO.StringReader("a" & vbTab & vbTab & "c"))))
+        Dim unclosed = Threading.Tasks.Task.Run(Function() Rows(Delimited(",", """").ConvertToDataset(New IO.StringReader("""open, no end"))))
+        Assert.True(unclosed.Wait(10000))
+        Assert.Equal({"open, no end||"}, unclosed.Result)
     End Sub
 
     <Fact>

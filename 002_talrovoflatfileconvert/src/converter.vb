@@ -146,13 +146,16 @@ Public Class converter
 
     conversionTransform = New System.Xml.Xsl.XslCompiledTransform
 
-    conversionTransform.Load(XMLStyleSheet)
+    Try
+      conversionTransform.Load(XMLStyleSheet)
 
-    ' The stylesheet output goes into the same writer, after the declaration and processing
-    ' instructions.
-    conversionTransform.Transform(ConversionDataXML.CreateNavigator(), Nothing, ConversionWriter)
-    ConversionWriter.Flush()
-    ConversionWriter.Close()
+      ' The stylesheet output goes into the same writer, after the declaration and processing
+      ' instructions.
+      conversionTransform.Transform(ConversionDataXML.CreateNavigator(), Nothing, ConversionWriter)
+      ConversionWriter.Flush()
+    Finally
+      ConversionWriter.Close()
+    End Try
 
     Return True
 
@@ -165,7 +168,9 @@ Public Class converter
     OutputFilePath = OutputFilePath.Replace("""", "")
     XMLStyleSheetPath = XMLStyleSheetPath.Replace("""", "")
 
-    Return ConvertToFile(My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), OutputFilePath, XmlReader.Create(XMLStyleSheetPath), Overwrite, Nothing)
+    Using SourceFile As System.IO.TextReader = My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), XMLStyleSheet As XmlReader = XmlReader.Create(XMLStyleSheetPath)
+      Return ConvertToFile(SourceFile, OutputFilePath, XMLStyleSheet, Overwrite, Nothing)
+    End Using
 
   End Function
 
@@ -176,7 +181,9 @@ Public Class converter
     OutputFilePath = OutputFilePath.Replace("""", "")
     XMLStyleSheetPath = XMLStyleSheetPath.Replace("""", "")
 
-    Return ConvertToFile(My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), OutputFilePath, XmlReader.Create(XMLStyleSheetPath), Overwrite, ProcessingInstructions)
+    Using SourceFile As System.IO.TextReader = My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), XMLStyleSheet As XmlReader = XmlReader.Create(XMLStyleSheetPath)
+      Return ConvertToFile(SourceFile, OutputFilePath, XMLStyleSheet, Overwrite, ProcessingInstructions)
+    End Using
 
   End Function
 
@@ -210,7 +217,9 @@ Public Class converter
     'All processing instructions for Excel must be added together.
     ExcelProcessingInstructions = {"mso-application", "progid=""Excel.Sheet"""}
 
-    Return ConvertToFile(My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), OutputFilePath, XmlReader.Create(XMLStyleSheetPath), Overwrite, ExcelProcessingInstructions)
+    Using SourceFile As System.IO.TextReader = My.Computer.FileSystem.OpenTextFileReader(SourceFilePath), XMLStyleSheet As XmlReader = XmlReader.Create(XMLStyleSheetPath)
+      Return ConvertToFile(SourceFile, OutputFilePath, XMLStyleSheet, Overwrite, ExcelProcessingInstructions)
+    End Using
 
   End Function
 
@@ -228,7 +237,9 @@ Public Class converter
     'Remove quotes from path
     SourceFilePath = SourceFilePath.Replace("""", "")
 
-    Return ConvertToXML(My.Computer.FileSystem.OpenTextFileReader(SourceFilePath))
+    Using SourceFile As System.IO.TextReader = My.Computer.FileSystem.OpenTextFileReader(SourceFilePath)
+      Return ConvertToXML(SourceFile)
+    End Using
 
   End Function
 
@@ -241,7 +252,9 @@ Public Class converter
     'Remove quotes from path
     SourceFilePath = SourceFilePath.Replace("""", "")
 
-    Return ConvertFile(My.Computer.FileSystem.OpenTextFileReader(SourceFilePath))
+    Using SourceFile As System.IO.TextReader = My.Computer.FileSystem.OpenTextFileReader(SourceFilePath)
+      Return ConvertFile(SourceFile)
+    End Using
 
   End Function
 
@@ -308,7 +321,7 @@ Public Class converter
       Return RecordData
 
     Catch ex As Exception
-      Return Nothing
+      Throw
     End Try
   End Function
 
@@ -330,14 +343,14 @@ Public Class converter
         Dim FoundDelimiter As Integer = 0
         Dim FoundQuotes As Integer = 0
 
-        CurrLine = FileSource.ReadLine.Trim
+        CurrLine = FileSource.ReadLine.Trim(" "c)
 
         'Initialize the array, which will store each field
         RecordContentArray = Nothing
 
         Do
           'Check for the presence of text delimeters ("), which allow for multi-line text and means the delimeter is embedded within the text field.
-          If CurrLine.StartsWith(m_recordStructureInfo.TextQualifier) Then
+          If m_recordStructureInfo.TextQualifier <> "" AndAlso CurrLine.StartsWith(m_recordStructureInfo.TextQualifier) Then
             Dim SearchLoc As Integer = 1
 
             FoundQuotes = 0
@@ -347,7 +360,7 @@ Public Class converter
               SearchLoc = CurrLine.IndexOf(m_recordStructureInfo.TextQualifier, SearchLoc)
 
               'If the next two quotes exist and are quotes, the skip past both of them.
-              If SearchLoc + 2 > CurrLine.Length Then
+              If SearchLoc = -1 OrElse SearchLoc + 2 > CurrLine.Length Then
                 FoundDelimiter = -1 'Not found
                 Exit Do
               ElseIf CurrLine.Substring(SearchLoc + 1, m_recordStructureInfo.TextQualifier.Length) = m_recordStructureInfo.TextQualifier Then
@@ -382,16 +395,16 @@ Public Class converter
 
             'Read out the information and trim it
             Dim RecordValue As String = CurrLine
-            If RecordValue.StartsWith(m_recordStructureInfo.TextQualifier) Then
+            If m_recordStructureInfo.TextQualifier <> "" AndAlso RecordValue.StartsWith(m_recordStructureInfo.TextQualifier) Then
               RecordValue = RecordValue.Substring(1)
             End If
 
-            If RecordValue.EndsWith(m_recordStructureInfo.TextQualifier) Then
+            If m_recordStructureInfo.TextQualifier <> "" AndAlso RecordValue.EndsWith(m_recordStructureInfo.TextQualifier) Then
               RecordValue = RecordValue.Substring(0, RecordValue.Length - 1)
             End If
 
             'Remove any double quotes for escape characters.
-            RecordValue = RecordValue.Replace(m_recordStructureInfo.TextQualifier & m_recordStructureInfo.TextQualifier, m_recordStructureInfo.TextQualifier)
+            If m_recordStructureInfo.TextQualifier <> "" Then RecordValue = RecordValue.Replace(m_recordStructureInfo.TextQualifier & m_recordStructureInfo.TextQualifier, m_recordStructureInfo.TextQualifier)
 
             RecordContentArray(ArrayUbound) = RecordValue
             CurrLine = CurrLine.Substring(FoundDelimiter + 1).Trim
@@ -411,21 +424,21 @@ Public Class converter
 
             'Read out the information and trim it
             Dim RecordValue As String = CurrLine.Substring(0, FoundDelimiter)
-            If RecordValue.StartsWith(m_recordStructureInfo.TextQualifier) Then
+            If m_recordStructureInfo.TextQualifier <> "" AndAlso RecordValue.StartsWith(m_recordStructureInfo.TextQualifier) Then
               RecordValue = RecordValue.Substring(1)
             End If
 
-            If RecordValue.EndsWith(m_recordStructureInfo.TextQualifier) Then
+            If m_recordStructureInfo.TextQualifier <> "" AndAlso RecordValue.EndsWith(m_recordStructureInfo.TextQualifier) Then
               RecordValue = RecordValue.Substring(0, RecordValue.Length - 1)
             End If
 
             'Remove any double quotes for escape characters.
-            RecordValue = RecordValue.Replace(m_recordStructureInfo.TextQualifier & m_recordStructureInfo.TextQualifier, m_recordStructureInfo.TextQualifier)
+            If m_recordStructureInfo.TextQualifier <> "" Then RecordValue = RecordValue.Replace(m_recordStructureInfo.TextQualifier & m_recordStructureInfo.TextQualifier, m_recordStructureInfo.TextQualifier)
 
             RecordContentArray(ArrayUbound) = RecordValue
             ' The text up to and including the delimiter is dropped, and the loop continues on the
             ' rest of the line.
-            CurrLine = CurrLine.Substring(FoundDelimiter + 1).Trim
+            CurrLine = CurrLine.Substring(FoundDelimiter + 1).Trim(" "c)
 
           End If
         Loop
@@ -435,7 +448,7 @@ Public Class converter
       Return RecordData
 
     Catch ex As Exception
-      Return Nothing
+      Throw
     End Try
 
   End Function
@@ -443,7 +456,7 @@ Public Class converter
   ''' <summary>
   ''' The names "records" and "record" become the root and row element names in GetXml output, so
   ''' stylesheets must match them. Every column is a String. A duplicate field name makes
-  ''' Columns.Add throw, and the conversion then returns Nothing.
+  ''' Columns.Add throw, and the conversion throws that error.
   ''' </summary>
   Private Sub InitializeDataset(ByRef Data As DataSet)
 
