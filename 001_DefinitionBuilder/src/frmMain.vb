@@ -332,15 +332,13 @@ Public Class frmMain
     End Sub
 
     Private Sub toolLockRecord_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles toolLockRecord.Click
-        Dim blnSuccess As Boolean
-
         'Read record properties from list.
         m_strRecordStart = lstvProperties.Items(0).SubItems(1).Text
         m_strRecordEnd = lstvProperties.Items(1).SubItems(1).Text
         m_strDataType = lstvProperties.Items(2).SubItems(1).Text
 
         'Lock record.
-        blnSuccess = OpenDataFile()
+        OpenDataFile()
     End Sub
 
     Private Sub toolAddField_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles toolAddField.Click
